@@ -1,0 +1,3 @@
+Public Class DataLayerStub
+
+End Class
