@@ -210,10 +210,11 @@ Public Class dCommon
         Try
 
 
-            Dim Rslt As String
+            Dim Rslt As Object
             ConnOpen()
             OleDbComm = New OleDb.OleDbCommand(SqlStr, Conn)
             Rslt = OleDbComm.ExecuteScalar()
+            If IsDBNull(Rslt) Then Rslt = Nothing
             Return Rslt
         Catch ex As Exception
             Throw ex

@@ -60,9 +60,10 @@ Public Class dCommonTests
     End Sub
 
     <Fact>
-    Sub ExecuteScalarReturnsFirstColumnOfFirstRowAsString()
+    Sub ExecuteScalarReturnsFirstColumnOfFirstRowAsStringOrNothingForNull()
         MakeTable("t_scalar", "a", "b")
         Assert.Equal("2", Db.ExecuteScalar("Select Id, Name From t_scalar Order By Id Desc"))
+        Assert.Null(Db.ExecuteScalar("Select Max(Id) From t_scalar Where Id > 9"))
     End Sub
 
     <Fact>
