@@ -367,7 +367,6 @@ Public Class dCommon
     'Returns : Empty Table
     Function GetEmptyTable(ByVal mTableName As String) As System.Data.DataTable
         Dim strSQL As String
-        Dim odptr As OleDb.OleDbDataAdapter
 
         Try
             strSQL = " select * from " & mTableName & " where 1=2"
@@ -378,7 +377,6 @@ Public Class dCommon
         Catch ex As Exception
             Throw ex
         Finally
-            odptr = Nothing
             ConnClose()
         End Try
     End Function
