@@ -289,7 +289,6 @@ Public Class dCommon
     '*********** Common Function to Delete from Database *********
     Function DeleteRecords(ByVal SqlStr As String) As Boolean
         Dim oledbComm As OleDb.OleDbCommand = New OleDb.OleDbCommand
-        Dim intRowsAffected As Integer
 
         Try
             ConnOpen()
@@ -297,7 +296,7 @@ Public Class dCommon
             oledbComm.CommandText = SqlStr
             oledbComm.Connection = Conn
             oledbComm.CommandType = CommandType.Text
-            intRowsAffected = oledbComm.ExecuteNonQuery()
+            oledbComm.ExecuteNonQuery()
             Return True
 
 
