@@ -256,7 +256,7 @@ Public Class dCommon
     '********** Common Function to Delete from Database *************
     Function DeleteRecord(ByVal SqlStr As String) As Boolean
         Dim dRow As DataRow
-        Dim dSet As New DataSet
+        Dim dSet As DataSet
 
 
         Try
@@ -321,7 +321,7 @@ Public Class dCommon
     '             Table and Column
     '*************************************************************  
     Function GetNextAutoNo(ByVal TableName As String, ByVal FieldName As String) As Integer
-        Dim dSet As New DataSet
+        Dim dSet As DataSet
         Dim strQuery As String
 
         Try
